@@ -521,6 +521,7 @@ Public Class frmPrincipal
         disco = ""
         procesador = ""
         Dim cadena As String = "provider=Microsoft.Jet.OLEDB.4.0;"
+        cadena &= "Data Source=" & vglb.rutaBDPPal
         Dim cn As New OleDb.OleDbConnection(cadena)
         cn.Open()
         Dim conexion As New ConexionBD(cn)

@@ -1,0 +1,35 @@
+-- Sample database: the tables and columns that the forms and helpers read, with rows for the
+-- sample machine (disk DISCO01, processor PROC01). Rows keyed by Disco hold disk & processor.
+CREATE TABLE LICENCIA (Disco TEXT, Procesador TEXT, Usuarios INTEGER, NombrePro TEXT, TipoLicencia INTEGER, FechaCaducidad DATETIME);
+INSERT INTO LICENCIA VALUES ('DISCO01', 'PROC01', NULL, NULL, NULL, NULL);
+INSERT INTO LICENCIA VALUES ('DISCO01PROC01', NULL, 5, 'Intel Core i5', 1, '2027-12-31');
+CREATE TABLE EMPRESA (E_Nombre TEXT);
+INSERT INTO EMPRESA VALUES ('Café_Uno S.L.');
+CREATE TABLE VariablesGlobales (Disco TEXT, Parametros TEXT);
+INSERT INTO VariablesGlobales VALUES ('DISCO01PROC01', 'usuario1');
+CREATE TABLE radioButones (IdiomaTraductor TEXT);
+INSERT INTO radioButones VALUES ('ENG');
+CREATE TABLE DatosUsuario (carpetacliente TEXT, procesador TEXT, ididioma TEXT);
+INSERT INTO DatosUsuario VALUES ('DISCO01', 'PROC01', 'esp');
+CREATE TABLE Dimensiones (Disco TEXT, Ancho INTEGER, Alto INTEGER);
+INSERT INTO Dimensiones VALUES ('DISCO01PROC01', 840, 540);
+CREATE TABLE Colores (Disco TEXT, Formulario TEXT, Fondo TEXT, Letra TEXT, Foco TEXT, CajaTexto TEXT, Borde TEXT);
+INSERT INTO Colores VALUES ('DISCO01PROC01', 'AsistenciaAsistencia.frmPrincipal', '#2D2D30', 'WhiteSmoke', '#007ACC', 'White', 'SteelBlue');
+INSERT INTO Colores VALUES ('DISCO01PROC01', 'Asistencia.Asistencia.frmTestimonio', '#202020', 'WhiteSmoke', '#007ACC', 'White', 'SteelBlue');
+CREATE TABLE Traducciones (Idioma TEXT, Formulario TEXT, Control TEXT, Texto TEXT);
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'lblTitulo', 'Support request');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'Label1', 'Follow the steps to send your request to support.');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'Label4', '1. Request type');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'optConsulta', 'Question');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'optAveria', 'Fault');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'Button1', 'Next');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'Label5', '2. Write your question (over 40 characters)');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'Button2', 'Next');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'Label2', '3. Your contact details');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'Label7', 'Phone');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'lblEmailNoValido', 'Invalid email');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'cmdEnviar', 'Send');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'Label3', 'Would you rather talk to us?');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'Label9', 'Chat with support');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'cmd_Salir', 'Exit');
+INSERT INTO Traducciones VALUES ('ENG', 'frmPrincipal', 'Label8', 'Sending the request...');
