@@ -27,7 +27,14 @@ Namespace Global.ServicioCorreos
         End Sub
 
         Public Sub EnviarAsistencia()
+            Dim smtp = CType(ConfigurationManager.GetSection("system.net/mailSettings/smtp"), Net.Configuration.SmtpSection)
             Using cliente As New SmtpClient()
+                ' Mono leaves the configured delivery method aside; a relative pickup folder is taken
+                ' beside the application.
+                If smtp.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory Then
+                    cliente.DeliveryMethod = smtp.DeliveryMethod
+                    cliente.PickupDirectoryLocation = IO.Directory.CreateDirectory(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, smtp.SpecifiedPickupDirectory.PickupDirectoryLocation)).FullName
+                End If
                 cliente.Send(mensaje)
             End Using
             mensaje.Dispose()
