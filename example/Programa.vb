@@ -9,14 +9,12 @@ Module Programa
             Application.Run(If(formulario = "testimonio", New frmTestimonio(), CType(New frmPrincipal(), Form)))
             Return
         End If
-        ' The library's OleDbConnection, by name: System.Data holds a type of the same name.
-        Dim cn As Object = System.Activator.CreateInstance(GetType(frmPrincipal).Assembly.GetType("System.Data.OleDb.OleDbConnection"), "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & New Utilidades.VariablesIniciales().rutaBDPPal)
+        ' The library's OleDbConnection (stubs/), held as Object: this host doesn't reference System.Data.
+        Dim cn As Object = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & New Utilidades.VariablesIniciales().rutaBDPPal)
         cn.Open()
-        Dim tamaño As New Utilidades.Redimensionar(cn, "DISCO01", "PROC01")
-        If formulario = "testimonio" Then
-            Application.Run(frmTestimonio.Instance(cn, "DISCO01", "PROC01", tamaño, idioma))
-        Else
-            Application.Run(frmPrincipal.Instance(cn, "DISCO01", "PROC01", tamaño, idioma))
-        End If
+        ' Bound at run time: a call that takes the connection would need System.Data.
+        Dim tamaño As Object = System.Activator.CreateInstance(GetType(Utilidades.Redimensionar), cn, "DISCO01", "PROC01")
+        Dim tipo As System.Type = If(formulario = "testimonio", GetType(frmTestimonio), GetType(frmPrincipal))
+        Application.Run(tipo.GetProperty("Instance").GetValue(Nothing, {cn, "DISCO01", "PROC01", tamaño, idioma}))
     End Sub
 End Module
