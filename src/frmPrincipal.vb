@@ -42,14 +42,14 @@ Public Class frmPrincipal
     Private Shared mInstance As frmPrincipal
 
     ''' <summary>
-    ''' Builds the form only on the first call; later calls bring the existing form to the front and
-    ''' ignore the arguments. Only cmd_Salir clears mInstance.
+    ''' Builds the form on the first call and after the form was closed; later calls bring the
+    ''' existing form to the front and ignore the arguments.
     ''' </summary>
     Shared ReadOnly Property Instance(ByVal conexion As OleDb.OleDbConnection, disco As String, proc As String,
                                       ByVal tamaño As Redimensionar, ByVal idiomaTrad As String) As frmPrincipal
 
         Get
-            If mInstance Is Nothing Then
+            If mInstance Is Nothing OrElse mInstance.IsDisposed Then
                 mInstance = New frmPrincipal(conexion, disco, proc, tamaño, idiomaTrad)
             Else
                 mInstance.Activate()
@@ -488,9 +488,8 @@ Public Class frmPrincipal
     End Sub
 
     ''' <summary>
-    ''' Cancelling the dialog leaves cnLicencia unset. Errors while opening the file are caught by
-    ''' the inner Try, so the message box appears only for errors raised while building the
-    ''' connection.
+    ''' Cancelling the dialog leaves cnLicencia unset. An error while opening the file is shown,
+    ''' and the connection is kept unopened.
     ''' </summary>
     Private Sub SeleccionarBaseDatos()
         Dim dialogo As New OpenFileDialog()
@@ -508,6 +507,7 @@ Public Class frmPrincipal
                     Try
                         cnLicencia.Open()
                     Catch exApertura As Exception
+                        MessageBox.Show("Error al abrir la base de datos: " & exApertura.Message)
                     End Try
                 End If
             Catch ex As Exception
@@ -551,12 +551,14 @@ Public Class frmPrincipal
 
     Public Function obtenerNombreBD() As String
         Dim bdEmpresa As String = ""
+        ' Without a database (the file dialog was cancelled) there is no name.
+        If cnLicencia Is Nothing Then Return bdEmpresa
         ' Fallback name: the file name up to its first underscore, in capitals. For example,
         ' "abc_2.mdb" gives "ABC".
         bdEmpresa = Split(Path.GetFileName(cnLicencia.DataSource), "_")(0)
-        ' When the connection string contains "data source" or "server", the connection's Database
-        ' property is used instead.
-        If (LCase(con._conexion.ConnectionString).Contains("data source")) Or (LCase(con._conexion.ConnectionString).Contains("server")) Then
+        ' When the connection string contains "data source" or "server" and names a database, the
+        ' connection's Database property is used instead; a Jet file names none.
+        If ((LCase(con._conexion.ConnectionString).Contains("data source")) Or (LCase(con._conexion.ConnectionString).Contains("server"))) AndAlso cnLicencia.Database <> "" Then
             bdEmpresa = cnLicencia.Database
         End If
         Return UCase(bdEmpresa)

@@ -67,8 +67,8 @@ Public Class frmTestimonio
     End Sub
     ''' <summary>
     ''' ObtenerDisco_Procesador runs first because Redimensionar and Colorear need StrDisco and
-    ''' StrProcesador. AbroConexion must leave bd set, because obtenerNombreBD reads bd.DataSource
-    ''' directly.
+    ''' StrProcesador. When the file dialog is cancelled, bd stays Nothing and obtenerNombreBD
+    ''' gives an empty name.
     ''' </summary>
     Public Sub New()
         clasevariablesIniciales = New Utilidades.VariablesIniciales
@@ -166,11 +166,11 @@ Public Class frmTestimonio
                     strConn2 = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source= " & path1
 
                     bd = New OleDbConnection(strConn2)
-                    ' An open failure is caught without a message, leaving bd assigned but not
-                    ' open.
+                    ' An open failure is shown, leaving bd assigned but not open.
                     Try
                         bd.Open()
                     Catch ex As Exception
+                        MessageBox.Show("Error al leer el archivo especificado: " & ex.Message)
 
                     End Try
 
@@ -186,12 +186,14 @@ Public Class frmTestimonio
     Function obtenerNombreBD() As String
 
         Dim cad = ""
+        If bd Is Nothing Then Return cad
         ' Takes the file name and keeps the text before the first ".mdb", which is case-sensitive.
         ' For example, "C:\x\Empresa1.mdb" gives "Empresa1", which is returned as "EMPRESA1".
         cad = Split(System.IO.Path.GetFileName(bd.DataSource), ".mdb")(0)
-        ' The test runs on the whole connection string, lower-cased, so a path such as
-        ' "C:\BaseDatos\e.mdb" matches and bd.Database is used instead of the file name.
-        If LCase(objConBD._conexion.ConnectionString).Contains("datos") = True Or LCase(objConBD._conexion.ConnectionString).Contains("base") = True Then
+        ' The test runs on the whole connection string, lower-cased; when it matches and the
+        ' connection names a database, bd.Database is used instead of the file name. A Jet file,
+        ' such as "C:\BaseDatos\e.mdb", names none and keeps the file name.
+        If (LCase(objConBD._conexion.ConnectionString).Contains("datos") = True Or LCase(objConBD._conexion.ConnectionString).Contains("base") = True) AndAlso bd.Database <> "" Then
             cad = bd.Database
         End If
 

@@ -32,10 +32,11 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
-        ''' <summary>The database file's name without extension.</summary>
+        ''' <summary>The string's Initial Catalog: a Jet file has no catalog, so empty for a .mdb.</summary>
         Public Overrides ReadOnly Property Database As String
             Get
-                Return IO.Path.GetFileNameWithoutExtension(DataSource)
+                Dim m = Text.RegularExpressions.Regex.Match(cadena, "initial catalog\s*=([^;]*)", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                Return m.Groups(1).Value.Trim()
             End Get
         End Property
 

@@ -49,14 +49,14 @@ Public Class PruebasFormularios
         frm.txtTelefono.Text = "600111222"
         frm.cmdEnviar.PerformClick()
 
-        Assert.Equal("cliente@dominio.com" & vbCrLf & "BDPRINCIPAL" & vbCrLf & frm.txtConsulta.Text & vbCrLf,
+        Assert.Equal("cliente@dominio.com" & vbCrLf & "BDPRINCIPAL.MDB" & vbCrLf & frm.txtConsulta.Text & vbCrLf,
                      File.ReadAllText(Application.StartupPath & "\cliente.txt"))
         Dim correo = File.ReadAllText(Directory.GetFiles("correo", "*.eml").Single())
-        Assert.Contains("Asistencia BDPRINCIPAL CafeUno", correo)
+        Assert.Contains("Asistencia BDPRINCIPAL.MDB CafeUno", correo)
         Assert.Contains("filename=cliente.txt", correo)
         Dim inicio = correo.IndexOf("base64" & vbCrLf & vbCrLf) + 10
         Dim cuerpo = Text.Encoding.UTF8.GetString(Convert.FromBase64String(correo.Substring(inicio, correo.IndexOf(vbCrLf & vbCrLf, inicio) - inicio)))
-        For Each linea In {"Empresa: CafeUno SL", "De: cliente@dominio.com", "Para: BDPRINCIPAL", "Consulta: " & frm.txtConsulta.Text,
+        For Each linea In {"Empresa: CafeUno SL", "De: cliente@dominio.com", "Para: BDPRINCIPAL.MDB", "Consulta: " & frm.txtConsulta.Text,
                            "Usuario: usuario1", "Teléfono: 600111222", "Tipo de licencia: Anual", "Disco: DISCO01",
                            "Procesador: PROC01", "Número de usuarios: 5"}
             Assert.Contains(linea & vbCrLf, cuerpo)
@@ -119,7 +119,11 @@ Public Class PruebasFormularios
         frm.ObtenerDisco_Procesador(disco, procesador)
         Assert.Equal({"DISCO01", "PROC01"}, {disco, procesador})
         frm.cmd_Salir.PerformClick()
-        Assert.NotSame(frm, AbrirPrincipal("ESP"))
+        Dim nuevo = AbrirPrincipal("ESP")
+        Assert.NotSame(frm, nuevo)
+        ' Closed by its close box, not by cmd_Salir, it is built again too.
+        nuevo.Close()
+        Assert.False(AbrirPrincipal("ESP").IsDisposed)
     End Sub
 
     <Fact>
