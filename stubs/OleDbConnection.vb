@@ -27,18 +27,21 @@ Namespace Global.System.Data.OleDb
         ''' <summary>The file after "Data Source=", trimmed; empty when the string names none.</summary>
         Public Overrides ReadOnly Property DataSource As String
             Get
-                Dim m = Text.RegularExpressions.Regex.Match(cadena, "data source\s*=([^;]*)", Text.RegularExpressions.RegexOptions.IgnoreCase)
-                Return m.Groups(1).Value.Trim()
+                Return ValorDeCadena("data source")
             End Get
         End Property
 
         ''' <summary>The string's Initial Catalog: a Jet file has no catalog, so empty for a .mdb.</summary>
         Public Overrides ReadOnly Property Database As String
             Get
-                Dim m = Text.RegularExpressions.Regex.Match(cadena, "initial catalog\s*=([^;]*)", Text.RegularExpressions.RegexOptions.IgnoreCase)
-                Return m.Groups(1).Value.Trim()
+                Return ValorDeCadena("initial catalog")
             End Get
         End Property
+
+        ''' <summary>The value of a key of the connection string, trimmed; empty when the string names none.</summary>
+        Private Function ValorDeCadena(ByVal clave As String) As String
+            Return Text.RegularExpressions.Regex.Match(cadena, clave & "\s*=([^;]*)", Text.RegularExpressions.RegexOptions.IgnoreCase).Groups(1).Value.Trim()
+        End Function
 
         Public Overrides ReadOnly Property ServerVersion As String
             Get
