@@ -13,7 +13,7 @@ Imports System.Text.RegularExpressions
 
 Public Class frmTestimonio
 #Region "Variables que nos pasan"
-    Dim bd1 As OleDbConnection
+    Dim bdInformes As OleDbConnection
     ''' <summary>
     ''' Company database connection, either passed in or opened from the file dialog; objConBD runs
     ''' every query of this form through it.
@@ -31,11 +31,11 @@ Public Class frmTestimonio
     ''' </summary>
     Dim wAncho As Double
     Dim wAlto As Double
-    Dim lblIdioma As String
-    Dim rutaBDEmpresa As String
+    Dim idioma As String
+    Dim discoProcesador As String
     Dim claseIdioma As Utilidades.Idiomas
-    Dim colorfondo As Color
-    Dim colortexto As Color
+    Dim colorBorde As Color
+    Dim colorTexto As Color
     Dim objConBD As Utilidades.ConexionBD
 #End Region
     ''' <summary>
@@ -58,8 +58,8 @@ Public Class frmTestimonio
         objcolor = New Utilidades.Colorear(bd, StrDisco, StrProcesador, System.Reflection.Assembly.GetExecutingAssembly.GetName().Name & "." & Me.GetType.ToString)
         objRedimensionar = tamaño
 
-        lblIdioma = idiomaTrad
-        rutaBDEmpresa = StrDisco & StrProcesador
+        idioma = idiomaTrad
+        discoProcesador = StrDisco & StrProcesador
         AbroConexionInformes()
         'Obtengo el nombre de la empresa
         nombreBDEmpresa = obtenerNombreBD()
@@ -77,15 +77,15 @@ Public Class frmTestimonio
         objConBD = New Utilidades.ConexionBD(bd)
         objRedimensionar = New Utilidades.Redimensionar(bd, StrDisco, StrProcesador)
         objcolor = New Utilidades.Colorear(bd, StrDisco, StrProcesador, System.Reflection.Assembly.GetExecutingAssembly.GetName().Name & "." & Me.GetType.ToString)
-        rutaBDEmpresa = StrDisco & StrProcesador
+        discoProcesador = StrDisco & StrProcesador
         AbroConexionInformes()
         'Obtengo el nombre de la empresa
         nombreBDEmpresa = obtenerNombreBD()
         ' Language stays "esp" when datosusuario has no row or its ididioma is null.
-        lblIdioma = "esp"
-        Dim DT2 As DataTableReader = objConBD.ConsultaBD_DataTableReader("select ididioma from datosusuario")
-        If DT2.Read Then
-            lblIdioma = IIf(IsDBNull(DT2.Item("ididioma")), "esp", DT2.Item("ididioma"))
+        idioma = "esp"
+        Dim DT As DataTableReader = objConBD.ConsultaBD_DataTableReader("select ididioma from datosusuario")
+        If DT.Read Then
+            idioma = IIf(IsDBNull(DT.Item("ididioma")), "esp", DT.Item("ididioma"))
         End If
         lanzarPrincipal()
     End Sub
@@ -123,25 +123,25 @@ Public Class frmTestimonio
         wAlto = Me.Height
 
         TraducirFormulario()
-        colortexto = objcolor.Obtenercolorletra
+        colorTexto = objcolor.Obtenercolorletra
         ' Taken after ColorearFormulario so it reflects the applied colour scheme.
-        colorfondo = cmd_Salir.FlatAppearance.BorderColor
+        colorBorde = cmd_Salir.FlatAppearance.BorderColor
     End Sub
     Private Sub TraducirFormulario()
         ' Spanish needs no pass; any other code creates Idiomas and translates the form's controls
         ' using bd.
-        If lblIdioma <> "esp" Then
+        If idioma <> "esp" Then
             claseIdioma = New Utilidades.Idiomas
             claseIdioma.TraducirFormulario(bd, Me)
         End If
     End Sub
 
     Public Sub AbroConexionInformes()
-        Dim strConn3 As String
+        Dim cadenaInformes As String
 
-        strConn3 = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source= " & clasevariablesIniciales.rutaBDPPal
+        cadenaInformes = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source= " & clasevariablesIniciales.rutaBDPPal
 
-        bd1 = New OleDbConnection(strConn3)
+        bdInformes = New OleDbConnection(cadenaInformes)
     End Sub
     Private Sub AbroConexion()
 
@@ -153,19 +153,18 @@ Public Class frmTestimonio
         openDialog.RestoreDirectory = True
 
 
-        ' ShowDialog returns a DialogResult, and 1 is DialogResult.OK; any other result leaves bd
-        ' unassigned.
-        If openDialog.ShowDialog() = 1 Then
+        ' Any result other than OK leaves bd unassigned.
+        If openDialog.ShowDialog() = DialogResult.OK Then
             Try
-                Dim path1 As String = openDialog.FileName
+                Dim ruta As String = openDialog.FileName
 
-                If path1.Length > 0 Then
+                If ruta.Length > 0 Then
 
                     'si la longitud es > 0 entonces es que ha especificado un archivo,
-                    Dim strConn2 As String
-                    strConn2 = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source= " & path1
+                    Dim cadenaConexion As String
+                    cadenaConexion = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source= " & ruta
 
-                    bd = New OleDbConnection(strConn2)
+                    bd = New OleDbConnection(cadenaConexion)
                     ' An open failure is shown, leaving bd assigned but not open.
                     Try
                         bd.Open()
@@ -206,16 +205,16 @@ Public Class frmTestimonio
     Public Sub ObtenerDisco_Procesador(ByRef disco As String, ByRef procesador As String)
         disco = ""
         procesador = ""
-        Dim strConn2 As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source= " & clasevariablesIniciales.rutaBDPPal
-        Dim bd2 As New OleDbConnection(strConn2)
-        bd2.Open()
-        Dim objConbd As New Utilidades.ConexionBD(bd2)
-        Dim DT = objConbd.ConsultaBD_DataTableReader("SELECT * FROM DatosUsuario")
+        Dim cadenaConexion As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source= " & clasevariablesIniciales.rutaBDPPal
+        Dim bdPrincipal As New OleDbConnection(cadenaConexion)
+        bdPrincipal.Open()
+        Dim conPrincipal As New Utilidades.ConexionBD(bdPrincipal)
+        Dim DT = conPrincipal.ConsultaBD_DataTableReader("SELECT * FROM DatosUsuario")
         If DT.Read Then
             disco = DT.Item("carpetacliente")
             procesador = DT.Item("procesador")
         End If
-        bd2.Close()
+        bdPrincipal.Close()
     End Sub
 
     Private Sub txtConsulta_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtConsulta.TextChanged
@@ -340,7 +339,6 @@ Public Class frmTestimonio
             If nombreBDEmpresa = "" Then nombreBD = ""
             progreso.Value += 20
 
-            Dim vacio As String = ""
             Dim destino As String = ""
             If nombreBDEmpresa.Contains("") Then
                 nombreBD = Replace(nombreBD, "", "")
