@@ -33,11 +33,11 @@ Public Class frmPrincipal
     Dim anchura As Double
     Dim altura As Double
     Dim idioma As String
-    Dim mBDDs As String
+    Dim discoProcesador As String
     Dim nombreBD As String
     Dim idiomaTraductor As Utilidades.Idiomas
-    Dim colorF As Color
-    Dim colorTextoF As Color
+    Dim colorBorde As Color
+    Dim colorTexto As Color
 
     Private Shared mInstance As frmPrincipal
 
@@ -70,7 +70,7 @@ Public Class frmPrincipal
         Me.color = New Utilidades.Colorear(cnLicencia, dispo, proce, System.Reflection.Assembly.GetExecutingAssembly().GetName().Name + Me.GetType().ToString())
         redi = tamaño
         Me.idioma = idiomaTrad
-        mBDDs = dispo + proce
+        discoProcesador = dispo + proce
 
         AbroConexionInformes()
         nombreBD = obtenerNombreBD()
@@ -92,7 +92,7 @@ Public Class frmPrincipal
         con = New ConexionBD(cnLicencia)
         redi = New Redimensionar(cnLicencia, dispo, proce)
         Me.color = New Utilidades.Colorear(cnLicencia, dispo, proce, System.Reflection.Assembly.GetExecutingAssembly().GetName().Name + Me.GetType().ToString())
-        mBDDs = dispo + proce
+        discoProcesador = dispo + proce
 
         AbroConexionInformes()
         nombreBD = obtenerNombreBD()
@@ -212,10 +212,10 @@ Public Class frmPrincipal
                 End If
 
                 Dim util = New Utilidades1(con, dispo, proce, nombreBD, Application.StartupPath)  'se asgina un nombre al producto dependiendo del tipo
-                Dim tipoLlic As Integer = util.ObtenerTipoLic()
+                Dim tipoLic As Integer = util.ObtenerTipoLic()
                 ' Each known licence type maps to a label constant; any value not listed, for
                 ' example 5, 6 or 7, falls to PROV_CONTRATO.
-                Select Case tipoLlic
+                Select Case tipoLic
                     Case 0
                         version = VERSION_RECIENTE
                     Case 1
@@ -234,7 +234,7 @@ Public Class frmPrincipal
 
                 Dim fechaCad As String
                 ' Demo licences skip the expiry lookup and report SIN_DEFINIR.
-                If tipoLlic = TIPO_DEMO Then
+                If tipoLic = TIPO_DEMO Then
                     fechaCad = SIN_DEFINIR
                 Else
                     fechaCad = util.ObtenerFechaCaducidad().ToShortDateString()
@@ -263,12 +263,12 @@ Public Class frmPrincipal
                 End If
 
                 Dim idepro As String = versionPassword() 'obtenemos version y password
-                Dim procasine As String = nombreProcesador()  'obtenemos procesadores.
-                Dim numuser As String = numUsuarios()
+                Dim nombreProc As String = nombreProcesador()  'obtenemos procesadores.
+                Dim numeroUsuarios As String = numUsuarios()
 
-                Dim arrcontenido1 As String
+                Dim cuerpo As String
                 ' The full mail body: one labelled line per field, each ended with CR LF.
-                arrcontenido1 = EMPRESA & datoNombre & vbCrLf & _
+                cuerpo = EMPRESA & datoNombre & vbCrLf & _
                                 DE & txtEmail.Text & vbCrLf & _
                                 PARA & producto & vbCrLf & _
                                 ASUNTO & producto & " " & datoNombre & vbCrLf & _
@@ -281,23 +281,23 @@ Public Class frmPrincipal
                                 DISCO & dispo & vbCrLf & _
                                 PROCPROCESADOR & proce & vbCrLf & _
                                 FECHACADUCIDAD & fechaCad & vbCrLf & _
-                                NUMERODEUSUARIOS & CStr(numuser) & vbCrLf & _
+                                NUMERODEUSUARIOS & numeroUsuarios & vbCrLf & _
                                 ID & idepro & vbCrLf & _
-                                PROCESADOR & procasine & vbCrLf
+                                PROCESADOR & nombreProc & vbCrLf
 
-                Dim arrusuario As String
+                Dim contenidoArchivo As String
                 ' The attachment holds only the email, the product and the question; the other
                 ' data travels in the body.
-                arrusuario = txtEmail.Text & vbCrLf & _
+                contenidoArchivo = txtEmail.Text & vbCrLf & _
                             producto & vbCrLf & _
                             txtConsulta.Text & vbCrLf
 
-                CrearArchivo(arrusuario)
+                CrearArchivo(contenidoArchivo)
 
                 Dim listaAttachments As New List(Of String)
                 listaAttachments.Add(Application.StartupPath & "\" & txtEmail.Text.Split("@")(0) & ".txt")
-                Dim corre As New ServicioCorreos.EnviarCorreo(con, datoNombre, ASUNTOAS + producto + " " + datoNombre, arrcontenido1, asuntoCorreo, listaAttachments, "", "Soporte")
-                corre.EnviarAsistencia()
+                Dim correo As New ServicioCorreos.EnviarCorreo(con, datoNombre, ASUNTOAS + producto + " " + datoNombre, cuerpo, asuntoCorreo, listaAttachments, "", "Soporte")
+                correo.EnviarAsistencia()
                 .Value += 4
                 ' The progress panel is hidden again only after the mail call returns.
                 Panel4.Visible = False
@@ -328,14 +328,14 @@ Public Class frmPrincipal
     ''' Returns 0 when the machine has no LICENCIA row; Val also gives 0 for non-numeric text.
     ''' </summary>
     Friend Function numUsuarios() As Long
-        Dim numUsuarioss As Long = 0
+        Dim cantidadUsuarios As Long = 0
         Dim rs As DataTableReader
         rs = con.ConsultaBD_DataTableReader("SELECT Usuarios FROM [LICENCIA] where Disco = '" & (dispo & proce).Replace("'", "''") & "'")
         If rs.Read Then
-            numUsuarioss = Val(rs("Usuarios"))
+            cantidadUsuarios = Val(rs("Usuarios"))
         End If
         rs.Close()
-        Return numUsuarioss
+        Return cantidadUsuarios
     End Function
 
     ''' <summary>
@@ -362,7 +362,6 @@ Public Class frmPrincipal
     ''' </summary>
     Friend Function nombreProcesador() As String
 
-        Dim vglb As New VariablesIniciales
         Dim procesador As String = ""
         Dim processorFinal As String = ""
 
@@ -466,10 +465,10 @@ Public Class frmPrincipal
         Me.anchura = Me.Width 'se reobtienen las dimensiones del formulario vinculado a pantalla.
         Me.altura = Me.Height
         traducirSub()
-        colorTextoF = color.Obtenercolorletra
+        colorTexto = color.Obtenercolorletra
         ' The exit button's border colour is read only after ColorearFormulario has styled the
         ' form.
-        colorF = Me.cmd_Salir.FlatAppearance.BorderColor
+        colorBorde = Me.cmd_Salir.FlatAppearance.BorderColor
     End Sub
 
     Private Sub traducirSub()
@@ -482,9 +481,9 @@ Public Class frmPrincipal
     End Sub
 
     Public Sub AbroConexionInformes()
-        Dim Req As String
-        Req = "provider=Microsoft.Jet.OLEDB.4.0;"
-        Me.cnInformes = New OleDb.OleDbConnection(Req)
+        Dim cadena As String
+        cadena = "provider=Microsoft.Jet.OLEDB.4.0;"
+        Me.cnInformes = New OleDb.OleDbConnection(cadena)
     End Sub
 
     ''' <summary>
