@@ -503,11 +503,7 @@ Public Class frmPrincipal
                 If ruta.Length > 0 Then
                     Dim cadena As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & ruta
                     cnLicencia = New OleDb.OleDbConnection(cadena)
-                    Try
-                        cnLicencia.Open()
-                    Catch exApertura As Exception
-                        MessageBox.Show("Error al abrir la base de datos: " & exApertura.Message)
-                    End Try
+                    cnLicencia.Open()
                 End If
             Catch ex As Exception
                 MessageBox.Show("Error al abrir la base de datos: " & ex.Message)

@@ -165,13 +165,8 @@ Public Class frmTestimonio
                     cadenaConexion = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source= " & ruta
 
                     bd = New OleDbConnection(cadenaConexion)
-                    ' An open failure is shown, leaving bd assigned but not open.
-                    Try
-                        bd.Open()
-                    Catch ex As Exception
-                        MessageBox.Show("Error al leer el archivo especificado: " & ex.Message)
-
-                    End Try
+                    ' An open failure is shown by the Catch below, leaving bd assigned but not open.
+                    bd.Open()
 
                 End If
             Catch ex As Exception
